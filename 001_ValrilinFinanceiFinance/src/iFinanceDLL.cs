@@ -766,6 +766,23 @@ namespace Valrilin.Finance.iFinance
         #endregion
 
         #region Events
+        /// <summary>
+        /// Joins the Bonjour events to this form's handlers and announces this PC, whose
+        /// registration callback (RegistrarServico) then starts browsing for devices.
+        /// </summary>
+        private void frmPrincipal_Load(object sender, EventArgs e)
+        {
+            _objGerenciadorEventos = new Bonjour.DNSSDEventManager();
+            _objGerenciadorEventos.ServiceRegistered += new Bonjour._IDNSSDEvents_ServiceRegisteredEventHandler(this.RegistrarServico);
+            _objGerenciadorEventos.ServiceFound += new Bonjour._IDNSSDEvents_ServiceFoundEventHandler(this.DispositivoConectado);
+            _objGerenciadorEventos.ServiceLost += new Bonjour._IDNSSDEvents_ServiceLostEventHandler(this.DispositivoDesconectado);
+            _objGerenciadorEventos.ServiceResolved += new Bonjour._IDNSSDEvents_ServiceResolvedEventHandler(this.ResolverDispositivo);
+            _objGerenciadorEventos.QueryRecordAnswered += new Bonjour._IDNSSDEvents_QueryRecordAnsweredEventHandler(this.DispositivoResolvido);
+            _objGerenciadorEventos.OperationFailed += new Bonjour._IDNSSDEvents_OperationFailedEventHandler(this.OperacaoFalhou);
+
+            _objBonjour = new clsBonJour(_objGerenciadorEventos);
+        }
+
         public void RegistrarServico(Bonjour.DNSSDService service, Bonjour.DNSSDFlags flags, string name, string regType, string domain)
         {
             // Prefix used by DispositivoConectado to recognise and skip desktop services,
