@@ -9,6 +9,7 @@ namespace Valrilin.Finance.Fundos
     using System.IO;
     using System.Linq;
     using System.Net;
+    using System.Threading.Tasks;
 
     public class clsFundos
     {
@@ -235,7 +236,7 @@ namespace Valrilin.Finance.Fundos
             bool OverWriteExisting = true;
 
             ArqLocal = new DirectoryInfo(DirDados).FullName + "\\" + DataReferencia.ToString("yyyyMMdd") + ".zip";
-            ArqOrigem = "http://www.fundos-dados.example/ca/suporte/arquivos/fundos/" + DataReferencia.ToString("yyyyMMdd") + ".zip";
+            ArqOrigem = Settings.Default.EnderecoFundos + DataReferencia.ToString("yyyyMMdd") + ".zip";
 
             try
             {

@@ -32,5 +32,14 @@ namespace Valrilin.Finance.Fundos.Properties {
                 return ((string)(this["CADINFUNConnectionString"]));
             }
         }
+        
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("http://www.fundos-dados.example/ca/suporte/arquivos/fundos/")]
+        public string EnderecoFundos {
+            get {
+                return ((string)(this["EnderecoFundos"]));
+            }
+        }
     }
 }
