@@ -173,7 +173,7 @@ Public Class ucAnexarArquivos
             ' is always saved as JPEG and text as UTF-8, whatever the format of the source.
             If Not Clipboard.GetData(DataFormats.Bitmap) Is Nothing Then
                 Dim imgFigura As Image = Clipboard.GetImage
-                imgFigura.Save(geraNameFile(PathSalvar, "Imagem.jpg"), Imaging.ImageFormat.Jpeg)
+                imgFigura.Save(geraNameFile(PathSalvar, "Imagem.jpg").Replace("\", DirectorySeparatorChar), Imaging.ImageFormat.Jpeg)
             ElseIf Not Clipboard.GetData(DataFormats.Text) Is Nothing Then
                 System.IO.File.WriteAllText(geraNameFile(PathSalvar, "Texto.txt"), Clipboard.GetText, System.Text.Encoding.UTF8)
             ElseIf Not Clipboard.GetData(DataFormats.FileDrop) Is Nothing Then
@@ -464,7 +464,7 @@ Public Class ucAnexarArquivos
             Dim myScan As New clsEscanear
             Dim imgScan As Image = myScan.Escanear
             ' The file name comes from NomeArqTemp and is joined to the folder as a single path.
-            imgScan.Save(geraNameFile(PathSalvar + "\" + NomeArqTemp), Imaging.ImageFormat.Jpeg)
+            imgScan.Save(geraNameFile(PathSalvar + "\" + NomeArqTemp).Replace("\", DirectorySeparatorChar), Imaging.ImageFormat.Jpeg)
         Catch ex As Exception
             ' A cancelled scan is recognised only by this exact message text, and it ends
             ' silently. Any other exception shows the error dialog, so changing the wording on

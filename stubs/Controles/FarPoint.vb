@@ -57,9 +57,7 @@ Namespace FarPoint.Win.Spread
                             planilha.Columns.Add("C" & coluna, NomeColuna(coluna))
                         Next
                         While leitor.Read()
-                            Dim valores(leitor.FieldCount - 1) As Object
-                            leitor.GetValues(valores)
-                            planilha.Rows.Add(valores)
+                            planilha.Rows.Add(Enumerable.Range(0, leitor.FieldCount).Select(Function(coluna) leitor.GetValue(coluna)).ToArray())
                         End While
                         Dim aba As New TabPage(leitor.Name)
                         aba.Controls.Add(planilha)
