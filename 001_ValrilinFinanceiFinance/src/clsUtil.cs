@@ -270,9 +270,9 @@ namespace Valrilin.Finance.iFinance
                 if (SolicitarEnvio) ObjSockServidor.Send(Encoding.ASCII.GetBytes("ENV"));
 
                 byte[] clientData = new byte[tamanhoBuffer];
-                int receivedBytesLen = ObjSockServidor.Receive(clientData);
-                // Only a 3-byte first message is accepted before the header; anything else returns
-                // false.
+                // The 3-byte first message is read alone, so a header that arrives with it stays for
+                // the next read; a shorter one returns false.
+                int receivedBytesLen = ObjSockServidor.Receive(clientData, 3, SocketFlags.None);
                 if (receivedBytesLen == 3)
                 {
                     receivedBytesLen = ObjSockServidor.Receive(clientData);
