@@ -69,10 +69,7 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Class EditorButton
         Public Sub New(ByVal kind As ButtonPredefines)
-            Me.Kind = kind
         End Sub
-
-        Public ReadOnly Property Kind As ButtonPredefines
     End Class
 End Namespace
 
