@@ -284,12 +284,6 @@ Namespace DevExpress.XtraNavBar
 
     Public Class NavBarLinkEventArgs
         Inherits EventArgs
-
-        Public Sub New(ByVal link As NavBarItemLink)
-            Me.Link = link
-        End Sub
-
-        Public ReadOnly Property Link As NavBarItemLink
     End Class
 
     Public Delegate Sub NavBarLinkEventHandler(ByVal sender As Object, ByVal e As NavBarLinkEventArgs)
@@ -317,8 +311,8 @@ Namespace DevExpress.XtraNavBar
 
         Public Event LinkClicked As NavBarLinkEventHandler
 
-        Friend Sub Clicar(ByVal link As NavBarItemLink)
-            RaiseEvent LinkClicked(Me, New NavBarLinkEventArgs(link))
+        Friend Sub Clicar()
+            RaiseEvent LinkClicked(Me, New NavBarLinkEventArgs)
         End Sub
     End Class
 
@@ -339,7 +333,7 @@ Namespace DevExpress.XtraNavBar
 
         Protected Overrides Sub OnLinkClicked(ByVal e As LinkLabelLinkClickedEventArgs)
             MyBase.OnLinkClicked(e)
-            Item.Clicar(Me)
+            Item.Clicar()
         End Sub
     End Class
 
