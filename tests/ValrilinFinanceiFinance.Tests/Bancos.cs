@@ -6,7 +6,7 @@ using System.IO;
 using System.Threading;
 using Xunit;
 
-// The code parses dates as dd/MM/yyyy, as the finance program does under its Brazilian culture.
+// The data layer keeps one connection for the whole process: one test at a time.
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
 namespace Valrilin.Finance.iFinance.Tests
@@ -21,6 +21,7 @@ namespace Valrilin.Finance.iFinance.Tests
         public readonly string Finance;
         public readonly string IFinance;
 
+        // The code parses dates as dd/MM/yyyy, as the finance program does under its Brazilian culture.
         static Bancos()
         {
             CultureInfo.DefaultThreadCurrentCulture = new CultureInfo("pt-BR");
