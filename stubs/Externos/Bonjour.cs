@@ -171,15 +171,22 @@ namespace Bonjour
                 {
                     string[] linhas = File.ReadAllLines(arquivo);
                     if (linhas.Length < 5) continue;
+                    bool vivo;
                     try
                     {
-                        Process.GetProcessById(int.Parse(linhas[4]));
-                        servicos.Add(linhas);
+                        // Mono hands back the handle it already holds for the id and tells an ended
+                        // process only once asked whether it has exited.
+                        using (Process processo = Process.GetProcessById(int.Parse(linhas[4])))
+                            vivo = !processo.HasExited;
                     }
                     catch (ArgumentException)
                     {
-                        File.Delete(arquivo);
+                        vivo = false;
                     }
+                    if (vivo)
+                        servicos.Add(linhas);
+                    else
+                        File.Delete(arquivo);
                 }
                 catch (IOException)
                 {

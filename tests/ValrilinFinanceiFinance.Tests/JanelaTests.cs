@@ -1,4 +1,6 @@
 using System;
+using System.Diagnostics;
+using System.IO;
 using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
@@ -37,6 +39,45 @@ namespace Valrilin.Finance.iFinance.Tests
                     Janela.Esperar(() => !nomes().Contains(nome));
                     janela.Close();
                     servico.Stop();
+                }
+            });
+        }
+
+        [Fact]
+        public void DispositivoQueTerminaSaiDaListaEOOutroFica()
+        {
+            Janela.Rodar(() =>
+            {
+                using (Bancos bancos = new Bancos())
+                {
+                    string sufixo = Guid.NewGuid().ToString("N").Substring(0, 6);
+                    int porta = Janela.PortaLivre();
+                    Func<string, int, Process> iniciar = (nome, p) => Process.Start(new ProcessStartInfo(
+                        Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dispositivo.exe"),
+                        p + " \"" + bancos.Pasta + "/" + nome + "\" \"" + nome + "\"") { UseShellExecute = false });
+                    Process tabletA = iniciar("Tablet A " + sufixo, porta), tabletB = iniciar("Tablet B " + sufixo, Janela.PortaLivre());
+                    try
+                    {
+                        clsGerenciador gerenciador = new clsGerenciador();
+                        gerenciador.AbrirFormulario(bancos.Finance, "teste", false);
+                        Form janela = gerenciador.ObjPrincipal;
+                        ListBox lista = Janela.Controle<ListBox>(janela, "lbDispositivos");
+                        Func<string[]> nomes = () => lista.Items.Cast<PeerData>().Select(p => p.Name).Where(n => n.EndsWith(sufixo)).OrderBy(n => n).ToArray();
+                        Janela.Esperar(() => nomes().Length == 2);
+
+                        tabletB.Kill();
+                        Janela.Esperar(() => nomes().Length == 1);
+
+                        Assert.Equal(new[] { "Tablet A " + sufixo }, nomes());
+                        lista.SelectedItem = lista.Items.Cast<PeerData>().Single(p => p.Name == "Tablet A " + sufixo);
+                        Janela.Esperar(() => Janela.Controle<TextBox>(janela, "txtPorta").Text == porta.ToString());
+                        Assert.Equal("127.0.0.1", Janela.Controle<TextBox>(janela, "txtIP").Text);
+                        janela.Close();
+                    }
+                    finally
+                    {
+                        foreach (Process tablet in new[] { tabletA, tabletB }) if (!tablet.HasExited) tablet.Kill();
+                    }
                 }
             });
         }
