@@ -62,7 +62,7 @@ namespace Valrilin.Finance.iFinance.Tests
                         gerenciador.AbrirFormulario(bancos.Finance, "teste", false);
                         Form janela = gerenciador.ObjPrincipal;
                         ListBox lista = Janela.Controle<ListBox>(janela, "lbDispositivos");
-                        Func<string[]> nomes = () => lista.Items.Cast<PeerData>().Select(p => p.Name).Where(n => n.EndsWith(sufixo)).OrderBy(n => n).ToArray();
+                        Func<string[]> nomes = () => lista.Items.Cast<PeerData>().Select(p => p.Name).Where(n => n.EndsWith(sufixo)).ToArray();
                         Janela.Esperar(() => nomes().Length == 2);
 
                         tabletB.Kill();
