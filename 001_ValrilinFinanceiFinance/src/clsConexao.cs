@@ -128,8 +128,8 @@ namespace Valrilin.Finance.iFinance
         #endregion
 
         /// <summary>
-        /// Only the Access insert in SalvarLancamento assigns this transaction to its command.
-        /// Other commands run outside it.
+        /// On Access, SalvarLancamento runs its insert and the id and GUID lookups around it in this
+        /// transaction. Other commands run outside it.
         /// </summary>
         public static void BeginTrans()
         {
@@ -174,10 +174,11 @@ namespace Valrilin.Finance.iFinance
             try
             {
 
-                // Switching provider drops the cached object without closing it, so the next block
-                // builds a connection for the new type.
+                // Switching provider closes and drops the cached object, so the next block builds
+                // a connection for the new type.
                 if (TipoConexao != _tipoConexao)
                 {
+                    FecharBD();
                     ObjConexao = null;
                 }
 
@@ -245,6 +246,9 @@ namespace Valrilin.Finance.iFinance
             }
             catch (Exception)
             {
+                // A connection that failed, or the key file's, is not kept for the next call.
+                if (ObjConexao != null) ObjConexao.Close();
+                ObjConexao = null;
                 return null;
             }
 
@@ -629,9 +633,7 @@ namespace Valrilin.Finance.iFinance
 
                 _objParam = _objCmd.CreateParameter();
                 _objParam.ParameterName = "@Observação";
-                // The "hh" format is a 12-hour clock with no AM/PM marker, so 14:05 is written as
-                // "02:05".
-                _objParam.Value = "Importado de " + NomeDispositivo + " em " + DateTime.Now.ToString("dd/MM/yyyy hh:mm") + " por " + Usuario;
+                _objParam.Value = "Importado de " + NomeDispositivo + " em " + DateTime.Now.ToString("dd/MM/yyyy HH:mm") + " por " + Usuario;
                 _objCmd.Parameters.Add(_objParam);
             }
             else
@@ -1482,6 +1484,7 @@ namespace Valrilin.Finance.iFinance
             if (_tipoConexao == eTipoConexao.Access)
             {
                 _objCmd.CommandText = "select IDHexaDecimal from [" + NomeTabelaConta + "] where Id = @Id and data = @data";
+                _objCmd.Transaction = _objTransacao;
 
                 _objParam = _objCmd.CreateParameter();
                 _objParam.ParameterName = "@Id";
@@ -1559,6 +1562,7 @@ namespace Valrilin.Finance.iFinance
             {
                 Data = DateTime.Parse(Data.ToString("yyyy-MM-dd"));
                 _objCmd.CommandText = "select max(ID) from [" + objConta.NomeTabelaBD + "] where data = @data";
+                _objCmd.Transaction = _objTransacao;
 
                 _objParam = _objCmd.CreateParameter();
                 _objParam.ParameterName = "@data";
@@ -1594,7 +1598,7 @@ namespace Valrilin.Finance.iFinance
             {
                 // The join uses clng on both sides because TipoConta in BCONTAS and ID in
                 // TipoConta are not stored as the same type.
-                _objCmd.CommandText = "select b.Id, b.Agência, b.CodAgência, b.Conta, b.Saldo, b.TipoConta, b.DataSaldo, b.Banco, b.Moeda, b.cod_ban, b.dig_ver_ag, b.dig_ver_cc, t.TipoConta as NomeTipo from BCONTAS b inner join TipoConta t on clng(b.TipoConta) = clng(t.ID) where b.Encerrada = false and Id = @Id";
+                _objCmd.CommandText = "select b.Id, b.Agência, b.CodAgência, b.Conta, b.Saldo, b.TipoConta, b.DataSaldo, b.Banco, b.Moeda, b.cod_ban, b.dig_ver_ag, b.dig_ver_cc, t.TipoConta as NomeTipo from BCONTAS b inner join TipoConta t on clng(b.TipoConta) = clng(t.ID) where b.Encerrada = false and b.Id = @Id";
             }
             else
             {
@@ -2751,7 +2755,7 @@ namespace Valrilin.Finance.iFinance
             {
                 objBanco.NomeBanco = ds.Tables[0].Rows[0][1].ToString();
                 objBanco.CodigoBanco = ds.Tables[0].Rows[0][0].ToString();
-                objBanco.Sincronizado = bool.Parse(ds.Tables[0].Rows[0][2].ToString());
+                objBanco.Sincronizado = Convert.ToBoolean(ds.Tables[0].Rows[0][2]);
             }
             else
             {
@@ -2989,8 +2993,6 @@ namespace Valrilin.Finance.iFinance
                         // The table name is built from the same parts that GetTabelaBD later reads
                         // back from BCONTAS (Banco + CodAgência + Conta), so they must stay in
                         // sync. Cash accounts use "Conta Caixa" + "Caixa" + the account number.
-                        // Bank accounts drop anything after a '-' in the branch and account
-                        // numbers.
                         objConta.NomeTabelaBD = clsUtil.TChave("Conta CaixaCaixa" + objConta.Conta);
                     }
                     else if (objConta.Tipoconta == clsConta.eTipoConta.Cartao)
@@ -2999,7 +3001,7 @@ namespace Valrilin.Finance.iFinance
                     }
                     else
                     {
-                        objConta.NomeTabelaBD = clsUtil.TChave(objConta.Banco.NomeBanco + objConta.Agencia.Split('-')[0] + objConta.Conta.Split('-')[0]);
+                        objConta.NomeTabelaBD = clsUtil.TChave(objConta.Banco.NomeBanco + objConta.Agencia + objConta.Conta);
                     }
                     bool TabelaJaExiste = false;
                     // Probes for the table by selecting from it, and any error is taken to mean

@@ -106,9 +106,15 @@ namespace Valrilin.Finance.iFinance
             objZipForge.FileName = ArquivoZip;
             objZipForge.OpenArchive(FileMode.Open);
             objZipForge.BaseDir = DirUnzip;
-            objZipForge.ExtractFiles("*");
-            objZipForge.CloseArchive();
-            objZipForge.Dispose();
+            try
+            {
+                objZipForge.ExtractFiles("*");
+            }
+            finally
+            {
+                objZipForge.CloseArchive();
+                objZipForge.Dispose();
+            }
             // The zip is only deleted after extraction and closing, so a failed extraction leaves
             // it in place.
             if (deleteZip)
@@ -157,6 +163,7 @@ namespace Valrilin.Finance.iFinance
             ZipForge objZipForge = new ZipForge();
             objZipForge.FileName = outputPathAndFile;
             objZipForge.OpenArchive(FileMode.Create);
+            objZipForge.Password = password;
             objZipForge.BaseDir = dirZip;
             // dirZip is joined to "*" with no separator added, so it must already end with one.
             objZipForge.AddFiles(dirZip + @"*");
@@ -253,6 +260,7 @@ namespace Valrilin.Finance.iFinance
             }
             catch (SocketException Ex)
             {
+                if (br != null) br.Close();
                 return false;
             }
         }
@@ -329,6 +337,7 @@ namespace Valrilin.Finance.iFinance
             }
             catch (SocketException)
             {
+                if (brm != null) brm.Close();
                 return false;
             }
         }
@@ -355,7 +364,7 @@ namespace Valrilin.Finance.iFinance
             if (Directory.Exists(strSourceDir))
             {
                 //Verifica se é da mesma unidade de disco pra redirecionar se deve mover ou copiar
-                if (Directory.GetDirectoryRoot(strSourceDir) == Directory.GetDirectoryRoot(strDestDir))
+                if (bDelSource && Directory.GetDirectoryRoot(strSourceDir) == Directory.GetDirectoryRoot(strDestDir))
                 {
                     Directory.Move(strSourceDir, strDestDir);
                 }

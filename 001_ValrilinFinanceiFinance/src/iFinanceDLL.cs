@@ -196,7 +196,7 @@ namespace Valrilin.Finance.iFinance
                     }
                     cboCorrentista.Items.Clear();
                     ListaCorrentistas.Select(objCorrentista => objCorrentista).ToList().ForEach((objCorrentista) => { cboCorrentista.Items.Add(objCorrentista); });
-                    cboCorrentista.SelectedIndex = 0;
+                    if (cboCorrentista.Items.Count > 0) cboCorrentista.SelectedIndex = 0;
                 }
             }
         }
@@ -506,6 +506,7 @@ namespace Valrilin.Finance.iFinance
                 // reports it before any thread is started.
                 objPeer.Address = System.Net.IPAddress.Parse(txtIP.Text);
                 objPeer.Port = Int32.Parse(txtPorta.Text);
+                objPeer.Name = lbDispositivos.SelectedItem != null ? ((PeerData)lbDispositivos.SelectedItem).Name : null;
 
                 //Iniciar a Thread de Sincronizacao
                 Thread t = new Thread(new ParameterizedThreadStart(IniciaSincronizacao));
@@ -523,8 +524,7 @@ namespace Valrilin.Finance.iFinance
         {
             try
             {
-                // Name is null when the peer was built from the typed IP and port, because only
-                // Address and Port are set there.
+                // Name is the selected device's, or null when none is selected.
                 clsConexao.NomeDispositivo = ((PeerData)objIphoneThread).Name;
 
                 StatusImportacao = eStatus.Processando;
@@ -625,7 +625,7 @@ namespace Valrilin.Finance.iFinance
                 }
                 else
                 {
-                    MessageBox.Show("Ocorreu um erro desconhecido ao obter o arquivo de sincronização do iFinance. Verifique se o IP \"http://" + txtIP.Text + ":" + txtPorta.Text + "\" está acessível através do seu navegador de Internet.", "Erro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    MessageBox.Show("Ocorreu um erro desconhecido ao obter o arquivo de sincronização do iFinance. Verifique se o IP \"http://" + ((PeerData)objIphoneThread).Address + ":" + ((PeerData)objIphoneThread).Port + "\" está acessível através do seu navegador de Internet.", "Erro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     StatusImportacao = eStatus.Erro;
                 }
             }
@@ -736,6 +736,14 @@ namespace Valrilin.Finance.iFinance
 
         private void frmPrincipal_FormClosing(object sender, FormClosingEventArgs e)
         {
+            // As with the Sair button, which is disabled meanwhile, the window stays open while the
+            // sync thread still needs it.
+            if (StatusImportacao == eStatus.Processando)
+            {
+                e.Cancel = true;
+                return;
+            }
+
             // Releases the Bonjour browsing set up for this form before it closes.
             _objBonjour.Dispose();
 
@@ -847,9 +855,8 @@ namespace Valrilin.Finance.iFinance
             _objBJDnsResolver.Stop();
             _objBJDnsResolver = null;
 
-            // The port is written onto whichever peer is selected when the callback fires, not on
-            // the peer the resolve began for.
-            PeerData peer = (PeerData)lbDispositivos.SelectedItem;
+            // The port is written onto the peer the resolve began for.
+            PeerData peer = _objDadosDispositivo;
 
             //obtem o IP do dispositivo
             peer.Port = port;
@@ -881,9 +888,8 @@ namespace Valrilin.Finance.iFinance
                 _objBJDnsResolver.Stop();
                 _objBJDnsResolver = null;
 
-                // Like ResolverDispositivo, this targets the current selection. If the user picks
-                // another device while a query is running, that device receives this address.
-                PeerData peer = (PeerData)lbDispositivos.SelectedItem;
+                // Like ResolverDispositivo, this targets the peer the resolve began for.
+                PeerData peer = _objDadosDispositivo;
 
                 // The A record arrives as four bytes in network order. Reading them with
                 // BitConverter and passing the result to IPAddress(long) keeps that byte order on
@@ -948,6 +954,8 @@ namespace Valrilin.Finance.iFinance
 
                 try
                 {
+                    // A lookup still running for the previous selection is dropped.
+                    if (_objBJDnsResolver != null) _objBJDnsResolver.Stop();
                     _objBJDnsResolver = _objBJDnsService.Resolve
                     (0,
                         _objDadosDispositivo.InterfaceIndex, //interfaceIndex

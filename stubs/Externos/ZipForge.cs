@@ -14,6 +14,9 @@ namespace ComponentAce.Compression.ZipForge
         public string FileName { get; set; }
         public string BaseDir { get; set; }
 
+        /// <summary>Empty means no protection.</summary>
+        public string Password { set { _arquivo.Password = value; } }
+
         public void OpenArchive(FileMode mode)
         {
             _arquivo = mode == FileMode.Create ? ZipFile.Create(FileName) : new ZipFile(FileName);

@@ -1,7 +1,9 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Threading;
 using System.Threading.Tasks;
 using Xunit;
 
@@ -46,6 +48,28 @@ namespace Valrilin.Finance.iFinance.Tests
             envio.Connect(ouvinte.LocalEndpoint);
 
             Assert.False(new clsCliente(envio).EnviarArquivo(arquivo));
+        }
+
+        [Fact]
+        public void RecebimentoQueCaiDaFalseELiberaOArquivo()
+        {
+            string arquivo = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".zip");
+            TcpListener ouvinte = new TcpListener(IPAddress.Loopback, 0);
+            ouvinte.Start();
+            Socket envio = new Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp);
+            envio.Connect(ouvinte.LocalEndpoint);
+            Socket recebe = ouvinte.AcceptSocket();
+
+            // A header that promises 100 bytes, the first 4, then the connection is reset.
+            envio.Send(System.Text.Encoding.ASCII.GetBytes("REC"));
+            Thread.Sleep(200);
+            envio.Send(BitConverter.GetBytes(100).Concat(BitConverter.GetBytes(5)).Concat(System.Text.Encoding.ASCII.GetBytes("a.zip")).Concat(new byte[4]).ToArray());
+            Thread.Sleep(200);
+            envio.LingerState = new LingerOption(true, 0);
+            envio.Close();
+
+            Assert.False(clsUtil.ReceberArquivo(arquivo, recebe));
+            File.Open(arquivo, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close();
         }
     }
 }

@@ -81,6 +81,14 @@ namespace Valrilin.Finance.iFinance.Tests
                 Assert.Equal("Depósito Inicial", Bancos.Consultar(bancos.Finance, "select group_concat([Descrição]) from [Bradesco000112345]"));
                 Assert.Equal("Bradesco000112345", clsConta.GetTabelaBD(nova));
                 Assert.ThrowsAny<System.Data.Common.DbException>(() => new clsLancamento { Conta = nova, Valor = 1, Descricao = "", Data = DateTime.Today }.Salvar());
+
+                clsConta lida = clsConta.GetContaById((long)Bancos.Consultar(bancos.Finance, "select ID from BCONTAS where [Agência] = 'Reserva'"));
+                Assert.Equal(new object[] { "Reserva", "Bradesco" }, new object[] { lida.Nome, lida.Banco.NomeBanco });
+
+                // Branch and account numbers with a check digit after a hyphen.
+                clsConta hifen = new clsConta { Nome = "Salário", Tipoconta = clsConta.eTipoConta.Corrente, Agencia = "0002-1", Conta = "777-8", DigAgencia = "", DigConta = "", IdCorrentista = 9, Banco = nova.Banco, Pais = nova.Pais };
+                clsConexao.CriarConta(hifen);
+                Assert.Equal(hifen.NomeTabelaBD, clsConta.GetTabelaBD(hifen));
             }
         }
     }

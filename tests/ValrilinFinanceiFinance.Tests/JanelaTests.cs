@@ -2,6 +2,8 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
 using System.Threading;
 using System.Windows.Forms;
 using Bonjour;
@@ -98,6 +100,14 @@ namespace Valrilin.Finance.iFinance.Tests
                     Assert.Equal(0, correntistas.SelectedIndex);
                     Assert.Equal(7, gerenciador.ObjPrincipal.GetCorrentista().IdCorrentista);
                     gerenciador.ObjPrincipal.Close();
+
+                    // A database with no account holders still opens, with the list empty.
+                    Bancos.Executar(bancos.Finance, "delete from Classes");
+                    gerenciador = new clsGerenciador();
+                    gerenciador.AbrirFormulario(bancos.Finance, "teste", true);
+                    Assert.Empty(Janela.Controle<ComboBox>(gerenciador.ObjPrincipal, "cboCorrentista").Items);
+                    Assert.Null(gerenciador.ObjPrincipal.GetCorrentista());
+                    gerenciador.ObjPrincipal.Close();
                 }
             });
         }
@@ -136,6 +146,38 @@ namespace Valrilin.Finance.iFinance.Tests
                     Assert.Equal(frmPrincipal.eStatus.Aguardando, gerenciador.ObjPrincipal.StatusImportacao);
                     Assert.Equal("Aguardando início...", Janela.Controle<Label>(janela, "lblAcaoAtual").Text);
                     janela.Close();
+                }
+            });
+        }
+
+        [Fact]
+        public void JanelaFicaAbertaEnquantoSincronizaEAvisaQuemNaoResponde()
+        {
+            Janela.Rodar(() =>
+            {
+                using (Bancos bancos = new Bancos())
+                using (Mensagens mensagens = new Mensagens())
+                {
+                    // A device that takes the connection and never answers, until it goes away.
+                    TcpListener mudo = new TcpListener(IPAddress.Loopback, 0);
+                    mudo.Start();
+                    clsGerenciador gerenciador = new clsGerenciador();
+                    gerenciador.AbrirFormulario(bancos.Finance, "teste", false);
+                    Form janela = gerenciador.ObjPrincipal;
+                    Janela.Controle<TextBox>(janela, "txtIP").Text = "127.0.0.1";
+                    Janela.Controle<TextBox>(janela, "txtPorta").Text = ((IPEndPoint)mudo.LocalEndpoint).Port.ToString();
+
+                    Janela.Controle<Button>(janela, "btnSincronizar").PerformClick();
+                    Janela.Esperar(() => mudo.Pending());
+                    janela.Close();
+                    Assert.False(janela.IsDisposed);
+
+                    mudo.Stop();
+                    Janela.Esperar(() => gerenciador.ObjPrincipal.StatusImportacao == frmPrincipal.eStatus.Erro);
+                    Janela.Esperar(() => mensagens.Titulos.Count == 1);
+                    Assert.Equal(new[] { "Erro" }, mensagens.Titulos);
+                    janela.Close();
+                    Assert.True(janela.IsDisposed);
                 }
             });
         }
