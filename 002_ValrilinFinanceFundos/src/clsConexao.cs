@@ -1,6 +1,7 @@
 namespace Valrilin.Finance.Fundos
 {
     using System.Data.OleDb;
+    using System.Runtime.CompilerServices;
 
     class clsConexao
     {
@@ -12,6 +13,7 @@ namespace Valrilin.Finance.Fundos
             set { _objConFundos = value; }
         }
 
+        [MethodImpl(MethodImplOptions.Synchronized)]
         public static OleDbConnection GetConexaoFundos(string CaminhoBD)
         {
             try

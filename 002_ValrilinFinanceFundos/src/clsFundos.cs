@@ -9,6 +9,7 @@ namespace Valrilin.Finance.Fundos
     using System.IO;
     using System.Linq;
     using System.Net;
+    using System.Runtime.CompilerServices;
     using System.Threading.Tasks;
 
     public class clsFundos
@@ -179,23 +180,25 @@ namespace Valrilin.Finance.Fundos
                 }
                 else
                 {
-                    ListaErros.Add("O arquivo da data " + DataReferencia.ToString("dd/MM/yyyy") + " enviado pela CVM, não possui dados.");
+                    lock (ListaErros) ListaErros.Add("O arquivo da data " + DataReferencia.ToString("dd/MM/yyyy") + " enviado pela CVM, não possui dados.");
                 }
             }
             catch (Exception err)
             {
-                ListaErros.Add(err.Message);
+                lock (ListaErros) ListaErros.Add(err.Message);
             }
 
         }
 
+        // The parallel dates share one connection, so one save at a time.
+        [MethodImpl(MethodImplOptions.Synchronized)]
         private void SalvarFundos(string TabelaConta, double ValorFundo, DateTime DataFundo)
         {
             try
             {
                 if (TabelaConta != null && TabelaConta.IndexOf(']') >= 0)
                 {
-                    ListaErros.Add("Nome de tabela inválido: " + TabelaConta);
+                    lock (ListaErros) ListaErros.Add("Nome de tabela inválido: " + TabelaConta);
                     return;
                 }
 
@@ -209,6 +212,7 @@ namespace Valrilin.Finance.Fundos
                     parameter.Value = DataFundo;
                     command.Parameters.Add(parameter);
                     command.ExecuteNonQuery();
+                    command.Dispose();
 
                     command = conexao.CreateCommand();
                     command.CommandText = @"insert into [" + TabelaConta + "] (DATIND, VALIND) VALUES (@dataFundo, @valorFundo)";
@@ -221,11 +225,12 @@ namespace Valrilin.Finance.Fundos
                     parameter.Value = ValorFundo;
                     command.Parameters.Add(parameter);
                     command.ExecuteNonQuery();
+                    command.Dispose();
                 }
             }
             catch (Exception err)
             {
-                ListaErros.Add("Erro ao salvar dados no banco de dados: " + err.Message);
+                lock (ListaErros) ListaErros.Add("Erro ao salvar dados no banco de dados: " + err.Message);
             }
         }
 
@@ -252,19 +257,21 @@ namespace Valrilin.Finance.Fundos
                     }
                 }
 
-                WebClient myWebClient = new WebClient();
-                myWebClient.DownloadFile(ArqOrigem, ArqLocal);
+                using (WebClient myWebClient = new WebClient())
+                {
+                    myWebClient.DownloadFile(ArqOrigem, ArqLocal);
+                }
                 return true;
             }
             catch (Exception err)
             {
                 if (err.Message.Contains("404"))
                 {
-                    ListaErros.Add("A CVM não possui o arquivo de dados para o dia " + DataReferencia.ToString("dd/MM/yyyy") + ".");
+                    lock (ListaErros) ListaErros.Add("A CVM não possui o arquivo de dados para o dia " + DataReferencia.ToString("dd/MM/yyyy") + ".");
                 }
                 else
                 {
-                    ListaErros.Add("Erro ao efetuar download para data " + DataReferencia.ToString("dd/MM/yyyy") + ": " + err.Message);
+                    lock (ListaErros) ListaErros.Add("Erro ao efetuar download para data " + DataReferencia.ToString("dd/MM/yyyy") + ": " + err.Message);
                 }
                 return false;
             }
