@@ -215,6 +215,7 @@ Public Class FileView
                         Reg = Microsoft.Win32.Registry.LocalMachine
                         Reg = Reg.OpenSubKey("Software\Adobe\Acrobat Reader", False)
                         If Not Reg Is Nothing Then
+                            Reg.Close()
                             wbbView.Navigate("file:///" + FilesSelecteds(0).FullName)
                             SetTipoExibicao(TipoExibicao.HTML)
                         Else
@@ -301,9 +302,9 @@ Public Class FileView
             If (sfdSaveAs.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
                 Dim arqFileImage As New IO.FileInfo(pcbView.ImageLocation)
                 ' This copies the original file rather than the displayed bitmap, so the size mode
-                ' does not affect the saved file. Passing False means an existing target is never
-                ' overwritten.
-                arqFileImage.CopyTo(sfdSaveAs.FileName, False)
+                ' does not affect the saved file. An existing target is overwritten, as the dialog
+                ' has asked.
+                arqFileImage.CopyTo(sfdSaveAs.FileName, True)
             End If
         End If
     End Sub

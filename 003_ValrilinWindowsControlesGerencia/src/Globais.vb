@@ -71,7 +71,7 @@ Module Globais
         ' ".jpg" is always appended, even when NameFile already has an extension.
         nome += ".jpg"
         Do While IO.File.Exists(nome)
-            nome = IO.Path.GetFileNameWithoutExtension(nome) & x.ToString & IO.Path.GetExtension(nome)
+            nome = ffile.Name & x.ToString & IO.Path.GetExtension(nome)
             nome = path & "\" & nome
             x += 1
         Loop

@@ -18,6 +18,7 @@ Public Class clsControladordeAnexos
         objtela.UcAnexarArquivos1.NomeArqTemp = RemoveCaracteresInvalidos(nomearquivoscaner)
 
         objtela.ShowDialog()
+        objtela.Dispose()
         Return ""
     End Function
 

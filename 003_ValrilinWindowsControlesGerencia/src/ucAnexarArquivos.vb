@@ -174,6 +174,7 @@ Public Class ucAnexarArquivos
             If Not Clipboard.GetData(DataFormats.Bitmap) Is Nothing Then
                 Dim imgFigura As Image = Clipboard.GetImage
                 imgFigura.Save(geraNameFile(PathSalvar, "Imagem.jpg").Replace("\", DirectorySeparatorChar), Imaging.ImageFormat.Jpeg)
+                imgFigura.Dispose()
             ElseIf Not Clipboard.GetData(DataFormats.Text) Is Nothing Then
                 System.IO.File.WriteAllText(geraNameFile(PathSalvar, "Texto.txt"), Clipboard.GetText, System.Text.Encoding.UTF8)
             ElseIf Not Clipboard.GetData(DataFormats.FileDrop) Is Nothing Then
@@ -465,6 +466,7 @@ Public Class ucAnexarArquivos
             Dim imgScan As Image = myScan.Escanear
             ' The file name comes from NomeArqTemp and is joined to the folder as a single path.
             imgScan.Save(geraNameFile(PathSalvar + "\" + NomeArqTemp).Replace("\", DirectorySeparatorChar), Imaging.ImageFormat.Jpeg)
+            imgScan.Dispose()
         Catch ex As Exception
             ' A cancelled scan is recognised only by this exact message text, and it ends
             ' silently. Any other exception shows the error dialog, so changing the wording on
@@ -661,7 +663,7 @@ Public Class ucAnexarArquivos
 
                         ' The type shown is the extension in upper case without the dot; for
                         ' example, ".pdf" becomes "PDF".
-                        DefinirDadosArquivo(ArquivoExibicao.Name, TamanhoArquivo, ArquivoExibicao.Extension.ToUpper.Replace(".", ""), ArquivoExibicao.LastWriteTime.ToString("dd/MM/yyyy hh:mm"), ArquivoExibicao.LastAccessTime.ToString("dd/MM/yyyy hh:mm"), False)
+                        DefinirDadosArquivo(ArquivoExibicao.Name, TamanhoArquivo, ArquivoExibicao.Extension.ToUpper.Replace(".", ""), ArquivoExibicao.LastWriteTime.ToString("dd/MM/yyyy HH:mm"), ArquivoExibicao.LastAccessTime.ToString("dd/MM/yyyy HH:mm"), False)
                     End If
 
                     ' Every selected file is added to the preview, but only while the preview

@@ -32,6 +32,17 @@ Public Class VisualizacaoTests
             Mostrar(visor, Path.Combine(tela.Pasta, "foto.png"))
             Assert.True(visor.pcbView.Visible)
             Assert.Equal(Color.Red.ToArgb(), DirectCast(visor.pcbView.Image, Bitmap).GetPixel(20, 15).ToArgb())
+
+            ' Salvar como sobre um arquivo que já existe, com a substituição confirmada.
+            Dim copia As String = Path.Combine(tela.Pasta, "copia.png")
+            File.WriteAllText(copia, "antiga")
+            visor.EnabledSave = True
+            Using relogio As New Timer With {.Interval = 200}
+                AddHandler relogio.Tick, Sub() Responder(copia)
+                relogio.Start()
+                visor.mniImageSalvarComo.PerformClick()
+            End Using
+            Assert.Equal(File.ReadAllBytes(Path.Combine(tela.Pasta, "foto.png")), File.ReadAllBytes(copia))
         End Using
     End Sub
 
@@ -55,6 +66,26 @@ Public Class VisualizacaoTests
             Assert.Equal("Nenhum arquivo selecionado.", visor.lblInfo.Text)
             Assert.True(visor.lblInfo.Visible And Not visor.rtbView.Visible)
         End Using
+    End Sub
+
+    ' Answers OK to an open message box (the question whether to overwrite), or else fills the
+    ' save dialog's file name and saves. The click is posted, so that the timer is free to answer
+    ' the next window.
+    Private Shared Sub Responder(ByVal nome As String)
+        Dim janelas As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        Dim janela As Form = If(janelas.FirstOrDefault(Function(j) j.GetType().Name = "MessageBoxForm"), janelas.FirstOrDefault(Function(j) j.Text = "Salvar imagem como"))
+        If janela Is Nothing Then Exit Sub
+        Dim controles As New List(Of Control)
+        Dim pendentes As New Queue(Of Control)({janela})
+        While pendentes.Count > 0
+            For Each filho As Control In pendentes.Dequeue().Controls
+                controles.Add(filho)
+                pendentes.Enqueue(filho)
+            Next
+        End While
+        Dim botao As Button = controles.OfType(Of Button)().First(Function(b) b.Text = "OK" OrElse b.Text = "Save")
+        If botao.Text = "Save" Then controles.OfType(Of ComboBox)().First(Function(c) c.Top = botao.Top).Text = nome
+        botao.BeginInvoke(New MethodInvoker(AddressOf botao.PerformClick))
     End Sub
 
     Private Shared Sub Mostrar(ByVal visor As FileView, ByVal arquivo As String)
