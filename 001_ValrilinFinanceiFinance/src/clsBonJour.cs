@@ -25,6 +25,7 @@ namespace Valrilin.Finance.iFinance
 
         public void Dispose()
         {
+            objSocket.Close();
             try
             {
                 m_service.Stop();
