@@ -30,7 +30,7 @@ namespace Valrilin.Finance.iFinance
             {
                 m_service.Stop();
             }
-            catch (Exception Ex) {
+            catch (Exception) {
                 MessageBox.Show("Erro ao desregistrar o serviço do Bonjour neste computador.", "Erro");
             }
 

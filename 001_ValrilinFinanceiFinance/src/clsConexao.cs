@@ -563,7 +563,7 @@ namespace Valrilin.Finance.iFinance
             }
             // Computed before the branch but used only on Access, where the key is (Data, ID). The
             // id is the next number within that date, not across the whole table.
-            int Id = GetProximoIdLanc(objLancamento.Conta, objLancamento.Data); ;
+            int Id = GetProximoIdLanc(objLancamento.Conta, objLancamento.Data);
             _objCmd = ObjConexao.CreateCommand();
             // OleDb binds by position. Parameters must be added in exactly the column order of
             // this INSERT, including the ones added after the if/else (Data, Descricao,
@@ -734,7 +734,6 @@ namespace Valrilin.Finance.iFinance
             }
             else if (_tipoConexao == eTipoConexao.SQLite)
             {
-                DataSet ds = new DataSet();
                 _objCmd = ObjConexao.CreateCommand();
                 // Reads the new id as the table's largest id. This holds only while nothing else
                 // inserts into Lancamento between the insert and this query.
@@ -817,7 +816,7 @@ namespace Valrilin.Finance.iFinance
 
                 if (dsx != null && dsx.Tables != null && dsx.Tables[0] != null && dsx.Tables[0].Rows.Count > 0)
                 {
-                    dsx.Tables[0].AsEnumerable().Select(objRow => objRow).ToList().ForEach(objRow =>
+                    dsx.Tables[0].AsEnumerable().ToList().ForEach(objRow =>
                         {
                             _objCmd = ObjConexao.CreateCommand();
                             _objCmd.CommandText = "update CCTIPOS set Sigla = @sigla where Nome = @nome";
@@ -1457,14 +1456,14 @@ namespace Valrilin.Finance.iFinance
             if (_tipoConexao == eTipoConexao.Access)
             {
                 _objCmd.CommandText = "select max(ID) from BCONTAS";
-                string obj = _objCmd.ExecuteScalar().ToString();
-                if (obj.Equals(""))
+                string strMaxId = _objCmd.ExecuteScalar().ToString();
+                if (strMaxId.Equals(""))
                 {
                     return 1;
                 }
                 else
                 {
-                    return int.Parse(obj) + 1;
+                    return int.Parse(strMaxId) + 1;
                 }
             }
             else
@@ -1569,14 +1568,14 @@ namespace Valrilin.Finance.iFinance
                 _objParam.Value = Data;
                 _objCmd.Parameters.Add(_objParam);
 
-                string obj = _objCmd.ExecuteScalar().ToString();
-                if (obj.Equals(""))
+                string strMaxId = _objCmd.ExecuteScalar().ToString();
+                if (strMaxId.Equals(""))
                 {
                     return 1;
                 }
                 else
                 {
-                    return int.Parse(obj) + 1;
+                    return int.Parse(strMaxId) + 1;
                 }
             }
             else
@@ -2836,15 +2835,15 @@ namespace Valrilin.Finance.iFinance
             if (ds != null && ds.Tables != null && ds.Tables[0] != null && ds.Tables[0].Rows.Count > 0)
             {
                 clsBanco objBanco;
-                long outnom_ban;
+                long lngCodBanco;
                 foreach (DataRow objRow in ds.Tables[0].Rows)
                 {
                     objBanco = new clsBanco();
                     if (_tipoConexao == eTipoConexao.Access)
                     {
                         objBanco.NomeBanco = objRow["Nom_Ban"].ToString();
-                        long.TryParse(objRow["cod_ban"].ToString(), out outnom_ban);
-                        objBanco.IdBanco = outnom_ban;
+                        long.TryParse(objRow["cod_ban"].ToString(), out lngCodBanco);
+                        objBanco.IdBanco = lngCodBanco;
                         objBanco.Sincronizado = true;
                         objBanco.CodigoBanco = objRow["cod_ban"].ToString();
                     }
@@ -3439,20 +3438,20 @@ namespace Valrilin.Finance.iFinance
         public static long GetProximaIdBanco()
         {
             object retorno;
-            long outretorno = 0;
+            long lngProximoCodigo = 0;
             _objCmd = ObjConexao.CreateCommand();
             _objCmd.CommandText = "Select max(clng(cod_ban)) from BANCOS where isnumeric(cod_ban)";
 
             retorno = _objCmd.ExecuteScalar();
-            if (long.TryParse(retorno.ToString(), out outretorno))
+            if (long.TryParse(retorno.ToString(), out lngProximoCodigo))
             {
-                outretorno++;
+                lngProximoCodigo++;
             }
-            if (outretorno < 1017)
+            if (lngProximoCodigo < 1017)
             {
-                outretorno = 1017;
+                lngProximoCodigo = 1017;
             }
-            return outretorno;
+            return lngProximoCodigo;
         }
         /// <summary>
         /// Retorna a tabela de lançamentos da conta

@@ -218,11 +218,10 @@ namespace Valrilin.Finance.iFinance
                 // Sends "REC" and waits for any reply before the header, so the receiver is ready
                 // first.
                 ObjSockServidor.Send(Encoding.ASCII.GetBytes("REC"));
-                byte[] data2 = new byte[tamanhoBuffer];
-                ObjSockServidor.Receive(data2);
+                byte[] bufferResposta = new byte[tamanhoBuffer];
+                ObjSockServidor.Receive(bufferResposta);
 
                 ObjSockServidor.Send(allData);
-                int status = (int)br.BaseStream.Length;
                 // The remaining data goes in 8192-byte blocks, with a smaller final block for
                 // whatever is left.
                 while (bytesRead < br.BaseStream.Length)
@@ -258,7 +257,7 @@ namespace Valrilin.Finance.iFinance
                 }
 
             }
-            catch (SocketException Ex)
+            catch (SocketException)
             {
                 if (br != null) br.Close();
                 return false;
@@ -326,8 +325,7 @@ namespace Valrilin.Finance.iFinance
 
                     brm.Close();
                     Console.WriteLine("Dados foram enviados completamente.\n\n");
-                    byte[] buffer = new byte[256];
-                    buffer = Encoding.ASCII.GetBytes("SUCESSO");
+                    byte[] buffer = Encoding.ASCII.GetBytes("SUCESSO");
                     // Acknowledges with "SUCESSO", the reply the sender waits for.
                     ObjSockServidor.Send(buffer);
                     return true;
@@ -441,14 +439,14 @@ namespace Valrilin.Finance.iFinance
         public static byte[] StrToBigEndian(string str)
         {
             // Encodes as UTF-16 little-endian and converts to big-endian, e.g. "A" becomes 00 41.
-            Encoding ascii = Encoding.Unicode;
+            Encoding unicode = Encoding.Unicode;
             Encoding bigEndian = Encoding.BigEndianUnicode;
 
             // Convert string to byte array in little-endian Unicode format
-            byte[] asciiBytes = ascii.GetBytes(str);
+            byte[] unicodeBytes = unicode.GetBytes(str);
 
             // Perform conversion of bytes
-            byte[] bigEndianBytes = Encoding.Convert(ascii, bigEndian, asciiBytes);
+            byte[] bigEndianBytes = Encoding.Convert(unicode, bigEndian, unicodeBytes);
             return bigEndianBytes;
         }
     }

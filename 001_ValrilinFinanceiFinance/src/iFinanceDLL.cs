@@ -195,7 +195,7 @@ namespace Valrilin.Finance.iFinance
                         ListaCorrentistas = clsCorrentista.GetCorrentistas();
                     }
                     cboCorrentista.Items.Clear();
-                    ListaCorrentistas.Select(objCorrentista => objCorrentista).ToList().ForEach((objCorrentista) => { cboCorrentista.Items.Add(objCorrentista); });
+                    ListaCorrentistas.ForEach((objCorrentista) => { cboCorrentista.Items.Add(objCorrentista); });
                     if (cboCorrentista.Items.Count > 0) cboCorrentista.SelectedIndex = 0;
                 }
             }
