@@ -33,7 +33,7 @@ namespace Valrilin.Finance.Fundos
                     return ObjConFundos;
                 }
             }
-            catch (System.Exception err)
+            catch (System.Exception)
             {
                 return null;
             }

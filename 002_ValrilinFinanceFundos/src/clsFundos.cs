@@ -109,7 +109,7 @@ namespace Valrilin.Finance.Fundos
                     clsConexao.GetConexaoFundos(new DirectoryInfo(DirDados).FullName + "\\CADINFUN.MDB").Close();
                 }
             }
-            catch (Exception err)
+            catch (Exception)
             {
                 ListaErros.Add("Erro ao finalizar conexão com o banco de dados.");
             }
