@@ -3,43 +3,43 @@ Module Globais
     ''' Scales by 1024 per step; 1536 bytes gives "1.50 kb" and 3145728 gives "3.00 MB".
     ''' </summary>
     Public Function getTamanhoStrFile(ByVal fFile As IO.FileInfo) As String
-        Dim tmp As String = ""
+        Dim unidade As String = ""
         Dim tamanho As Double = fFile.Length
         If tamanho >= 1024 Then
             tamanho = tamanho / 1024
-            tmp = "kb"
+            unidade = "kb"
             If tamanho >= 1024 Then
                 tamanho = tamanho / 1024
-                tmp = "MB"
+                unidade = "MB"
                 ' GB is the largest unit, so 2048 GB prints as "2048.00 GB".
                 If tamanho >= 1024 Then
                     tamanho = tamanho / 1024
-                    tmp = "GB"
+                    unidade = "GB"
                 End If
             End If
         Else
-            tmp = "b"
+            unidade = "b"
         End If
-        Return tamanho.ToString("0.00") & " " & tmp.ToString
+        Return tamanho.ToString("0.00") & " " & unidade
     End Function
     Public Function getTamanhoStrFile(ByVal tFile As Double) As String
-        Dim tmp As String
+        Dim unidade As String
         Dim tamanho As Double = tFile
         If tamanho >= 1024 Then
             tamanho = tamanho / 1024
-            tmp = "kb"
+            unidade = "kb"
             If tamanho >= 1024 Then
                 tamanho = tamanho / 1024
-                tmp = "MB"
+                unidade = "MB"
                 If tamanho >= 1024 Then
                     tamanho = tamanho / 1024
-                    tmp = "GB"
+                    unidade = "GB"
                 End If
             End If
         Else
-            tmp = "b"
+            unidade = "b"
         End If
-        Return tamanho.ToString("0.00") & " " & tmp.ToString
+        Return tamanho.ToString("0.00") & " " & unidade
     End Function
     Public Function geraNameFile(ByVal pathDest As String, ByVal nameFile As String) As String
         Dim x As Long = 1
