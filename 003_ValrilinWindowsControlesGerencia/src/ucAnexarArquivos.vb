@@ -155,7 +155,7 @@ Public Class ucAnexarArquivos
             For Each Item As ListViewItem In lvwFiles.SelectedItems
                 ' Each file opens in the application Windows associates with its extension. The
                 ' first failure stops the loop.
-                Process.Start(PathSalvar + "\\" + Item.Text)
+                Process.Start(PathSalvar + "\" + Item.Text)
             Next
         Catch ex As Exception
             MsgBox("Ocorreu um erro ao abrir um ou mais arquivos selecionados: " + ex.Message, MsgBoxStyle.Critical, "Erro")
@@ -201,7 +201,7 @@ Public Class ucAnexarArquivos
                 Directory.CreateDirectory(PathSalvar)
             End If
 
-            Dim Item As New ListViewItem
+            Dim Item As ListViewItem
             Dim myDir As New DirectoryInfo(PathSalvar)
 
             lvwFiles.Items.Clear()
@@ -365,7 +365,7 @@ Public Class ucAnexarArquivos
         If lvwFiles.SelectedItems.Count > 0 AndAlso fbdControle.ShowDialog() = DialogResult.OK Then
             Try
                 For Each Item As ListViewItem In lvwFiles.SelectedItems
-                    Dim fil As New IO.FileInfo(PathSalvar + "\\" + Item.Text)
+                    Dim fil As New IO.FileInfo(PathSalvar + "\" + Item.Text)
                     File.Copy(fil.FullName, geraNameFile(fbdControle.SelectedPath, Item.Text))
                 Next
             Catch ex As Exception
@@ -387,7 +387,7 @@ Public Class ucAnexarArquivos
             If fbdControle.ShowDialog() = DialogResult.OK Then
                 Try
                     For Each Item As ListViewItem In lvwFiles.SelectedItems
-                        Dim fil As New IO.FileInfo(PathSalvar + "\\" + Item.Text)
+                        Dim fil As New IO.FileInfo(PathSalvar + "\" + Item.Text)
                         File.Move(fil.FullName, geraNameFile(fbdControle.SelectedPath, Item.Text))
                     Next
                 Catch ex As Exception
@@ -422,7 +422,7 @@ Public Class ucAnexarArquivos
                         ' Files go to the Recycle Bin, and with OnlyErrorDialogs the shell shows
                         ' only its error dialogs. The loop stops at the first failure, and the
                         ' files before it stay removed.
-                        FileIO.FileSystem.DeleteFile(PathSalvar + "\\" + Item.Text, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                        FileIO.FileSystem.DeleteFile(PathSalvar + "\" + Item.Text, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
                     Next
                 Catch ex As Exception
                     MsgBox("Não foi possível enviar para lixeira um ou mais arquivos selecionados." + ex.Message, MsgBoxStyle.Critical, "Erro")
@@ -446,7 +446,7 @@ Public Class ucAnexarArquivos
         ' default, which cancels the label edit.
         If PermitirAlteracoes Then
             Try
-                File.Move(PathSalvar + "\\" + NomeAntigo, geraNameFile(PathSalvar, NovoNome))
+                File.Move(PathSalvar + "\" + NomeAntigo, geraNameFile(PathSalvar, NovoNome))
                 RenomearArquivo = True
             Catch ex As Exception
                 MsgBox("Ocorreu um erro ao renomear o arquivo: " + ex.Message, MsgBoxStyle.Critical, "Erro")
@@ -648,7 +648,7 @@ Public Class ucAnexarArquivos
                 fvExibicao.ClearFilesList()
                 Dim tamanho As Double
                 For Each Item As ListViewItem In lvwFiles.SelectedItems
-                    ArquivoExibicao = New IO.FileInfo(PathSalvar + "\\" + Item.Text)
+                    ArquivoExibicao = New IO.FileInfo(PathSalvar + "\" + Item.Text)
                     ' With several items selected, only their total size is kept and it is shown
                     ' under "Vários arquivos". Per-file details are written only when exactly one
                     ' item is selected.
