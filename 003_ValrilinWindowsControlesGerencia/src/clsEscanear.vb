@@ -52,8 +52,7 @@ Public Class clsEscanear
     Private Function ObtemNomeTmp() As String
         ' Calls itself with a new random name until no file with that name exists.
         Dim NomeTempFile As String = "C:\Temp\" & System.IO.Path.GetRandomFileName & ".jpg"
-        Dim fileExists As Boolean = File.Exists(NomeTempFile)
-        If fileExists = True Then
+        If File.Exists(NomeTempFile) Then
             Return ObtemNomeTmp()
         Else
             ' this path is only a path object; no file or directory will be created
